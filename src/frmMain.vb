@@ -618,7 +618,7 @@ Public Class frmMain
             ' The archive path and the work folder are quoted so spaces survive. For
             ' C:\out\pack.zip and C:\app\work the command is: -urq "C:\out\pack.zip"
             ' "C:\app\work\" *
-            intRes = frmMain.Zip(0, String.Format("-urq {0} {1} *", """" & strPath & """", """" & strWorkPath & "\"""), Nothing, 0)
+            intRes = frmMain.Zip(0, String.Format("-urq {0} {1} *", """" & strPath & """", """" & strWorkPath & "\"""), "", 0)
         Else
             ' Without the DLL a nonzero result is forced so the fallback below runs.
             intRes = 1

@@ -41,8 +41,10 @@ Public Class FrmMainTests
                     strMessages.Add(dlg.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg))
                 Else
                     ' The folder first: Mono's dialog refuses a file while its own folder is missing.
-                    cbo.Text = Path.GetDirectoryName(strPaths(intNext))
-                    dlg.AcceptButton.PerformClick()
+                    If Directory.Exists(Path.GetDirectoryName(strPaths(intNext))) Then
+                        cbo.Text = Path.GetDirectoryName(strPaths(intNext))
+                        dlg.AcceptButton.PerformClick()
+                    End If
                     cbo.Text = strPaths(intNext)
                     intNext = intNext + 1
                 End If
@@ -214,5 +216,33 @@ Public Class FrmMainTests
         Assert.Equal("BL : ナイフキル - c.wav", lst.Items(1))
         Assert.Equal("GR : ヘッドショット", lst.Items(41))
         Assert.Equal("GR : ナイフキル - a.wav", lst.Items(42))
+    End Sub
+
+    <Fact>
+    Public Sub MakePackageZipsWavesWithSetupIni()
+        Dim strZip As String = Path.Combine(strTemp, "pack.zip")
+        Start()
+        Press("btnChange", MakeWave("one.wav"))
+        lst.SelectedIndex = 41
+        Press("btnChange", MakeWave("two.wav"))
+        Press("btnMakePackage", strZip)
+        Assert.Empty(strMessages)
+        Using objZip As New Compression.ZipArchive(File.OpenRead(strZip))
+            Assert.Equal({"one.wav", "setup.ini", "two.wav"}, objZip.Entries.Select(Function(e) e.FullName).OrderBy(Function(n) n))
+            Using objReader As New StreamReader(objZip.GetEntry("setup.ini").Open())
+                Assert.Equal({"[files]", "copy0=one.wav,rez\Snd2\english\Message\Headshot_BL.wav", "copy1=two.wav,rez\Snd2\english\Message\Headshot_GR.wav"}, objReader.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+            End Using
+        End Using
+        Assert.False(Directory.Exists(Path.Combine(strApp, "work")))
+    End Sub
+
+    <Fact>
+    Public Sub MakePackageFallsBackToFolderWhenZipFails()
+        Start()
+        Press("btnChange", MakeWave("one.wav"))
+        Press("btnMakePackage", Path.Combine(strTemp, "missing", "pack.zip"))
+        Assert.Equal({Path.Combine(strTemp, "missing") & "\pack 内のファイルを手動で圧縮してください"}, strMessages)
+        Assert.Equal({"one.wav", "setup.ini"}, Directory.GetFiles(Path.Combine(strTemp, "missing", "pack")).Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
+        Assert.False(Directory.Exists(Path.Combine(strApp, "work")))
     End Sub
 End Class
