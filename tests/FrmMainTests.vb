@@ -245,4 +245,22 @@ Public Class FrmMainTests
         Assert.Equal({"one.wav", "setup.ini"}, Directory.GetFiles(Path.Combine(strTemp, "missing", "pack")).Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
         Assert.False(Directory.Exists(Path.Combine(strApp, "work")))
     End Sub
+
+    <Fact>
+    Public Sub BootInstallerStartsSetupBesideProgramElseSaysMissing()
+        Dim strSetup As String = Path.Combine(strApp, "CF_SE_Setup.exe")
+        Dim started As List(Of Process)
+        Start()
+        File.Move(strSetup, strSetup & ".away")
+        Try
+            Press("btnBootInstaller")
+        Finally
+            File.Move(strSetup & ".away", strSetup)
+        End Try
+        Assert.Equal({"CF_SE_Setup.exe が見つかりませんでした"}, strMessages)
+        Press("btnBootInstaller")
+        started = Process.GetProcessesByName("mono-sgen").Where(Function(p) File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains("CF_SE_Setup.exe")).ToList()
+        started.ForEach(Sub(p) p.Kill())
+        Assert.NotEmpty(started)
+    End Sub
 End Class
