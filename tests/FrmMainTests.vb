@@ -107,8 +107,13 @@ Public Class FrmMainTests
         Return strPath
     End Function
 
+    ''' <summary>
+    ''' The file that Play loaded. Mono's Play loads it on another thread, so this waits for the
+    ''' load, before the test removes the file.
+    ''' </summary>
     Private Function PlayedFile() As String
         Dim objPlayer As Media.SoundPlayer = frm.GetType().GetField("player", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)
+        Threading.SpinWait.SpinUntil(Function() objPlayer.IsLoadCompleted, 10000)
         Return Path.GetFullPath(objPlayer.SoundLocation.Replace("\", "/"))
     End Function
 
