@@ -11,14 +11,10 @@ Public Class InitialFile
     ''' Returns the key's value, or strDefault when the file, the section or the key is missing.
     ''' </summary>
     Public Function GetInitial(ByVal strFileName As String, ByVal strSection As String, ByVal strKey As String, ByVal strDefault As String) As String
-        Dim strLines As New List(Of String)
+        Dim strLines As List(Of String) = ReadLines(strFileName)
         Dim intRow As Integer
         Dim strLine As String
 
-        If File.Exists(strFileName) = False Then
-            Return strDefault
-        End If
-        strLines.AddRange(File.ReadAllLines(strFileName, Encoding.UTF8))
         intRow = FindKey(strLines, strSection, strKey, 0)
         If intRow < 0 Then
             Return strDefault
@@ -33,13 +29,10 @@ Public Class InitialFile
     ''' is left alone.
     ''' </summary>
     Public Sub SetInitial(ByVal strFileName As String, ByVal strSection As String, ByVal strKey As String, ByVal strValue As String)
-        Dim strLines As New List(Of String)
+        Dim strLines As List(Of String) = ReadLines(strFileName)
         Dim intRow As Integer
         Dim intEnd As Integer
 
-        If File.Exists(strFileName) = True Then
-            strLines.AddRange(File.ReadAllLines(strFileName, Encoding.UTF8))
-        End If
         intRow = FindKey(strLines, strSection, strKey, intEnd)
         If intRow >= 0 Then
             strLines(intRow) = strKey & "=" & strValue
@@ -51,6 +44,17 @@ Public Class InitialFile
         End If
         File.WriteAllLines(strFileName, strLines, New UTF8Encoding(False))
     End Sub
+
+    ''' <summary>
+    ''' The file's lines, or none when the file is missing.
+    ''' </summary>
+    Private Function ReadLines(ByVal strFileName As String) As List(Of String)
+        Dim strLines As New List(Of String)
+        If File.Exists(strFileName) = True Then
+            strLines.AddRange(File.ReadAllLines(strFileName, Encoding.UTF8))
+        End If
+        Return strLines
+    End Function
 
     ''' <summary>
     ''' Returns the row of the key in the first section of that name, or -1. intEnd receives the
