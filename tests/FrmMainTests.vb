@@ -228,14 +228,14 @@ Public Class FrmMainTests
         Dim strZip As String = Path.Combine(strTemp, "pack.zip")
         Start()
         Press("btnChange", MakeWave("one.wav"))
-        lst.SelectedIndex = 41
+        lst.SelectedIndex = 60
         Press("btnChange", MakeWave("two.wav"))
         Press("btnMakePackage", strZip)
         Assert.Empty(strMessages)
         Using objZip As New Compression.ZipArchive(File.OpenRead(strZip))
             Assert.Equal({"one.wav", "setup.ini", "two.wav"}, objZip.Entries.Select(Function(e) e.FullName).OrderBy(Function(n) n))
             Using objReader As New StreamReader(objZip.GetEntry("setup.ini").Open())
-                Assert.Equal({"[files]", "copy0=one.wav,rez\Snd2\english\Message\Headshot_BL.wav", "copy1=two.wav,rez\Snd2\english\Message\Headshot_GR.wav"}, objReader.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+                Assert.Equal({"[files]", "copy0=one.wav,rez\Snd2\english\Message\Headshot_BL.wav", "copy1=two.wav,rez\Snd2\english\Message\Found_B_Bomb_GR_1_C.wav"}, objReader.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
             End Using
         End Using
         Assert.False(Directory.Exists(Path.Combine(strApp, "work")))
