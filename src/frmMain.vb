@@ -604,35 +604,38 @@ Public Class frmMain
         
         strWorkPath = Application.StartupPath & "\work"
         System.IO.Directory.CreateDirectory(strWorkPath)
-        objIni = New InitialFile
-        For i = 0 To mstrWave.GetUpperBound(0)
-            If mstrWave(i) <> "" Then
-                objIni.SetInitial(strWorkPath & "\setup.ini", "files", "copy" & setCount, System.IO.Path.GetFileName(mstrWave(i)) & "," & mstrWrite(i))
-                ' Overwrite is allowed because one file may be chosen for several slots. The name
-                ' check at selection keeps different files from sharing a name.
-                File.Copy(mstrWave(i), strWorkPath & "\" & System.IO.Path.GetFileName(mstrWave(i)), True)
-                setCount = setCount + 1
+        Try
+            objIni = New InitialFile
+            For i = 0 To mstrWave.GetUpperBound(0)
+                If mstrWave(i) <> "" Then
+                    objIni.SetInitial(strWorkPath & "\setup.ini", "files", "copy" & setCount, System.IO.Path.GetFileName(mstrWave(i)) & "," & mstrWrite(i))
+                    ' Overwrite is allowed because one file may be chosen for several slots. The name
+                    ' check at selection keeps different files from sharing a name.
+                    File.Copy(mstrWave(i), strWorkPath & "\" & System.IO.Path.GetFileName(mstrWave(i)), True)
+                    setCount = setCount + 1
+                End If
+            Next i
+            If mblnZip = True Then
+                ' The archive path and the work folder are quoted so spaces survive. For
+                ' C:\out\pack.zip and C:\app\work the command is: -urq "C:\out\pack.zip"
+                ' "C:\app\work\" *
+                intRes = frmMain.Zip(0, String.Format("-urq {0} {1} *", """" & strPath & """", """" & strWorkPath & "\"""), "", 0)
+            Else
+                ' Without the DLL a nonzero result is forced so the fallback below runs.
+                intRes = 1
             End If
-        Next i
-        If mblnZip = True Then
-            ' The archive path and the work folder are quoted so spaces survive. For
-            ' C:\out\pack.zip and C:\app\work the command is: -urq "C:\out\pack.zip"
-            ' "C:\app\work\" *
-            intRes = frmMain.Zip(0, String.Format("-urq {0} {1} *", """" & strPath & """", """" & strWorkPath & "\"""), "", 0)
-        Else
-            ' Without the DLL a nonzero result is forced so the fallback below runs.
-            intRes = 1
-        End If
-        If intRes <> 0 Then
-            ' Any nonzero result is taken as failure. The files go to a folder beside the chosen
-            ' archive, named after it without extension; for example, C:\out\pack.zip gives
-            ' C:\out\pack. This must happen before the work folder is deleted below.
-            CopyDirectory(strWorkPath, System.IO.Path.GetDirectoryName(strPath) & "\" & System.IO.Path.GetFileNameWithoutExtension(strPath))
-            MsgBox(Path.GetDirectoryName(strPath) & "\" & System.IO.Path.GetFileNameWithoutExtension(strPath) & " 内のファイルを手動で圧縮してください", MsgBoxStyle.Exclamation, "圧縮に失敗しました")
-        End If
-        ' The work folder is removed in both outcomes, so the next package starts from an empty
-        ' setup.ini.
-        Directory.Delete(strWorkPath, True)
+            If intRes <> 0 Then
+                ' Any nonzero result is taken as failure. The files go to a folder beside the chosen
+                ' archive, named after it without extension; for example, C:\out\pack.zip gives
+                ' C:\out\pack. This must happen before the work folder is deleted below.
+                CopyDirectory(strWorkPath, System.IO.Path.GetDirectoryName(strPath) & "\" & System.IO.Path.GetFileNameWithoutExtension(strPath))
+                MsgBox(Path.GetDirectoryName(strPath) & "\" & System.IO.Path.GetFileNameWithoutExtension(strPath) & " 内のファイルを手動で圧縮してください", MsgBoxStyle.Exclamation, "圧縮に失敗しました")
+            End If
+        Finally
+            ' The work folder is removed in every outcome, a failed copy too, so the next package
+            ' starts from an empty setup.ini.
+            Directory.Delete(strWorkPath, True)
+        End Try
     End Sub
     
     Public Shared Sub CopyDirectory(ByVal sourceDirName As String, ByVal destDirName As String)
