@@ -45,7 +45,7 @@ Public Class frmMain
     Private mblnZip As Boolean
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim strCaptopn As String
+        Dim strCaption As String
         Dim intZipVer As Integer
 
         ' A work folder left by an interrupted MakePackage is removed here. Its setup.ini is
@@ -72,8 +72,8 @@ Public Class frmMain
         End Try
         ' Items are added in caption order, so a list index is also the index into mstrCaption,
         ' mstrWrite and mstrWave. Every handler relies on this.
-        For Each strCaptopn In mstrCaption
-            lstSE.Items.Add(strCaptopn)
+        For Each strCaption In mstrCaption
+            lstSE.Items.Add(strCaption)
         Next
         lstSE.SelectedIndex = 0
     End Sub
