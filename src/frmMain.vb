@@ -46,7 +46,6 @@ Public Class frmMain
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strCaption As String
-        Dim intZipVer As Integer
 
         ' A work folder left by an interrupted MakePackage is removed here. Its setup.ini is
         ' written key by key, so stale copyN keys from an earlier run would otherwise end up in
@@ -65,7 +64,7 @@ Public Class frmMain
         Try
             ' DllImport binds on the first call, so a missing Zip32j raises here and is caught.
             ' mblnZip then sends MakePackage straight to the uncompressed-folder fallback.
-            intZipVer = frmMain.ZipGetVersion()
+            frmMain.ZipGetVersion()
             mblnZip = True
         Catch exp As Exception
             mblnZip = False
